@@ -1,0 +1,5 @@
+Public Interface IServer
+
+    Function GetServerMessage(ByVal ClientName As String) As String
+
+End Interface

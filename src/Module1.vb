@@ -13,7 +13,7 @@ Module Module1
         Dim channel As New HttpChannel(1)
         Try
 
-            ChannelServices.RegisterChannel(DirectCast(channel, IChannel), False)
+            ChannelServices.RegisterChannel(channel, False)
 
             Dim remoteServerType As Type = Type.GetType("RemoteServer.CServer")
 

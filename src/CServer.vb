@@ -14,9 +14,6 @@ Public Class CServer
         Console.WriteLine("**Call By :: " & sClientCallsInOrder & " :: " & ClientName & " :: " & Now.ToString)
         GetServerMessage = Nothing
         If ClientName IsNot Nothing Then
-            If ClientName.ToUpper() = "CLIENT_A" Then
-                Dim byePressed As Object = 10
-            End If
             GetServerMessage = "Hello " & ClientName & "! Welcome at Remote Server"
         End If
         Console.WriteLine("   Finish :: " & sClientCallsInOrder & " :: " & ClientName & " :: " & Now.ToString)
